@@ -1,0 +1,227 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Public Const NULL As Long = 0&
+
+    '程序数据文件夹
+    Dim CurrentDir As String
+    Dim ResourceDir As String
+
+    ' 图片文件夹路径
+    Dim Picdir As String
+
+    Dim AppIcon As Icon
+
+    Private myentries As List(Of Fly) = New List(Of Fly)()
+
+    '程序计时器，控制速率
+    Dim FreshMe As Double = 1
+
+    '是时间控制变量
+    Public Numpic As Integer
+
+    Public existPicNumber As Integer
+    '工具消耗大量时间，建议设置时，单独设置，每次只设置一个变量
+    Private LogicNumber As Integer
+
+    '存储显示窗口标题
+    Private ShownTitle As String = ""
+
+    Private TaskString As System.Text.StringBuilder = New System.Text.StringBuilder()
+
+    Private InfoString As System.Text.StringBuilder = New System.Text.StringBuilder()
+
+    '是否需要透明
+    Dim ImageIsTransparency As Boolean = True
+
+    ' 固定飞行图片数目
+    Dim Old_FlyCount As String = ""
+
+    ' 标志时间变化触发的窗体事件
+    Dim TimeChangedWhenShote As Boolean = False
+
+    ' 标志飞行方向变化
+    Private changeFlyDirection As Boolean = False
+
+    ' 标志透明度变化
+    Private ChangeCanOpacity As Boolean = False
+
+    ' 标志飞行轨迹变化
+    Dim Oldcurve_direction As Boolean = False
+
+    ' 标志矩阵变换
+    Dim NewMatrixs As Boolean = False
+
+    ' 标志飞行速度倍率变化
+    Dim oldspeedRate As Boolean = False
+
+    Dim FreshedBitmaps As List(Of Boolean) = New List(Of Boolean)()
+
+    ' 表示已飞行次数
+    Private FlyTimes As Integer
+
+    Public SaveDir As String
+
+    ' 目录编号
+    Dim dirNumber As Integer = 1
+
+    ' 标志时钟频率变化
+    Dim haveFreshedClock As Boolean
+
+    ' 标志窗口是可见状态
+    Dim beVisiable As Boolean
+
+    'Windows 窗体设计器所必需的
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents 打开图片ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 一键关闭ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 一键冻结ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 帮助ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 退出ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents 轨迹ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 向右ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 向左ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 左右ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 向下ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 向上ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 上下ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 混合ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 顺时针ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 逆时针ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 反弹ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 矩阵ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 透明度ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 不透明ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_40 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_50 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_60 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_70 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_80 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents 关闭ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 原始大小ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 复制ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_90 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 加载ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 图片目录ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 时钟频率ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents 开机时启动ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents ToolStripComboBox1 As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents 选择目录ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuoXiaoMenu7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_20 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_30 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PNG透明ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 等比例缩小ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FTBSMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents taskbarMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 鼠标穿透ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 自动置顶ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripComboBox2 As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents VerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 通知区域图标自定义ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 通知区域图标默认ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+
+    Private Declare Function SetParent Lib "user32" (ByVal hWndChild As Integer, ByVal hWndNewParent As Integer) As Integer
+
+    Private Declare Function GetDiskFreeSpaceExA Lib "kernel32" (ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToCaller As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Long
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' 获取图片格式
+    ''' </summary>
+    ''' <param name="ImageFilePath">图片路径</param>
+    ''' <returns></returns>
+    Public Function GetImageFileForm(ByVal ImageFilePath As String) As ImageForm
+        Dim ForMat As ImageForm
+
+        ' Six bytes, indices 0 to 5. The tests below read only indices 0 to 4.
+        Dim Bytes(5) As Byte
+
+        If My.Computer.FileSystem.FileExists(ImageFilePath) Then
+
+            ' The stream is not opened unless FileExists returned True, so a missing path never
+            ' reaches FileMode.Open and returns -1 instead.
+            With New System.IO.FileStream(ImageFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+
+                ' The count returned by Read is not checked. A file shorter than six bytes leaves
+                ' the rest of the buffer at 0, so a 3-byte file is tested with bytes 3 to 5 all
+                ' equal to 0.
+                .Read(Bytes, 0, Bytes.Length)
+
+                ' The stream is closed before any test because every comparison below reads only
+                ' the buffer.
+                .Close()
+
+                If Bytes(0) = 66 And Bytes(1) = 77 Then
+                    ForMat = ImageForm.BMP
+                ElseIf Bytes(0) = 255 And Bytes(1) = 216 Then
+                    ForMat = ImageForm.JPEG
+                ElseIf Bytes(0) = 71 And Bytes(1) = 73 And Bytes(2) = 70 And Bytes(4) = 57 Then
+                    ForMat = ImageForm.GIF89
+                ElseIf Bytes(0) = 71 And Bytes(1) = 73 And Bytes(2) = 70 And Bytes(4) = 55 Then
+                    ForMat = ImageForm.GIF87
+                ElseIf Bytes(0) = 137 And Bytes(1) = 80 Then
+                    ForMat = ImageForm.PNG
+                ElseIf Bytes(0) = 73 And Bytes(1) = 73 Then
+                    ForMat = ImageForm.TIFF
+                ElseIf Bytes(0) = 77 And Bytes(1) = 77 Then
+                    ForMat = ImageForm.TIFF
+                ElseIf Bytes(2) = 1 And Bytes(4) = 1 Then
+                    ForMat = ImageForm.ICO
+                ElseIf Bytes(2) = 2 And Bytes(4) = 1 Then
+                    ForMat = ImageForm.CUR
+                ElseIf Bytes(0) = 82 And Bytes(1) = 73 And Bytes(2) = 70 And Bytes(3) = 70 Then
+                    ForMat = ImageForm.ANI
+                ElseIf Bytes(2) = 2 And Bytes(4) = 0 Then
+                    ForMat = ImageForm.TGA_Normal
+                ElseIf Bytes(2) = 16 And Bytes(4) = 0 Then
+                    ForMat = ImageForm.TGA_RLE
+                ElseIf Bytes(0) = 10 Then
+                    ForMat = ImageForm.PCX
+                Else
+                    ' A file that matches no pattern gets -1 through conversion to the enum.
+                    ForMat = -1
+                End If
+            End With
+        Else
+            ' A missing file also gives -1, so a caller cannot tell a missing file from an
+            ' unrecognised one.
+            ForMat = -1
+        End If
+
+        ' Every branch above assigns ForMat, so the value returned is always a match or -1.
+        Return ForMat
+
+    End Function
+
+End Class
