@@ -4,14 +4,14 @@ Partial Public Class Form1
     Private pic As List(Of Fly)
     Dim strbg As String
 
-    Dim sb_config As Text.StringBuilder, sb_config2 As Text.StringBuilder
+    Dim sb_config As New Text.StringBuilder, sb_config2 As New Text.StringBuilder
     Dim haschangeini As Boolean
     Dim changeini_name As String, changeini_skin As Boolean, changeini_sound As Boolean, changeini_skinnum As Integer
 
     ''' <summary>
     ''' Refuses to start more once 10 or more pictures exist, unless a skin change is pending.
     ''' </summary>
-    Private Sub 开始ToolStripMenuItem1_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub 开始ToolStripMenuItem1_Click(ByVal e As Object, ByVal m As EventArgs) Handles 托盘菜单项1_1.Click
         If Numpic > 0 Then
             isNormalRun()
         End If
@@ -89,8 +89,8 @@ Partial Public Class Form1
                 Application.DoEvents()
                 Threading.Thread.Sleep(200)
             End If
-            Timer1.Enabled = True
-            Timer2.Enabled = True
+            短间隔定时器.Enabled = True
+            长间隔定时器.Enabled = True
             StartFlyImages(swflist)
             changeini_skin = False
             haschangeini = True
@@ -99,30 +99,30 @@ Partial Public Class Form1
                 ' from swflist.
                 FlyGlobal.Images.Add(CType(swflist(i).Clone(), Image))
             Next
-            停止自己ToolStripMenuItem.Enabled = True
+            托盘菜单项2.Enabled = True
         End If
     End Sub
 
 #Region "停止自己"
 
-    Private Sub 停止自己ToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub 停止自己ToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles 托盘菜单项2.Click
         Dim i As Integer
-        ' Assumes pic holds at least Numpic entries; only running pictures are destroyed.
+        ' Assumes myentries holds at least Numpic entries; only running pictures are destroyed.
         For i = 0 To Numpic - 1
-            If pic(i).FlyStart Then
-                pic(i).Destroy()
+            If myentries(i).FlyStart Then
+                myentries(i).Destroy()
             End If
         Next ' i
     End Sub
 
 #End Region
 
-    Private Sub SoundToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub SoundToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles 托盘菜单项5.Click
         If changeini_sound Then
-            SoundToolStripMenuItem.Image = My.Resources.sound_off
+            托盘菜单项5.Image = My.Resources.sound_off
             changeini_sound = False
         Else
-            SoundToolStripMenuItem.Image = My.Resources.sound_on
+            托盘菜单项5.Image = My.Resources.sound_on
             changeini_sound = True
         End If
         BSAPI.WriteINI("Main", "", CStr(IIf(changeini_sound, "", "")), iniFileName)
@@ -132,7 +132,7 @@ Partial Public Class Form1
         Dim errnum As Integer = 0
         For i As Integer = 0 To Numpic - 1
             ' Any picture without an image path ends the whole application.
-            If pic(i).ImagePath = "" Then
+            If myentries(i).ImagePath = "" Then
                 errnum = errnum + 1
             End If
         Next

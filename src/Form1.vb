@@ -15,6 +15,11 @@ Partial Public Class Form1
 
     Private myentries As List(Of Fly) = New List(Of Fly)()
 
+    ' 设置文件
+    Dim iniFileName As String
+
+    Dim FlyRandom As Random = New Random()
+
     '程序计时器，控制速率
     Dim FreshMe As Double = 1
 
@@ -223,5 +228,90 @@ Partial Public Class Form1
         Return ForMat
 
     End Function
+
+    Private ReadOnly Property AppName As String
+        Get
+            Return My.Application.Info.Title
+        End Get
+    End Property
+
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        CurrentDir = Application.StartupPath
+        Picdir = IO.Path.Combine(CurrentDir, "pic")
+        IO.Directory.CreateDirectory(Picdir)
+        iniFileName = IO.Path.Combine(CurrentDir, AppName & ".ini")
+    End Sub
+
+    Private Sub MyMSGbox(ByVal Text As String, ByVal Caption As String)
+        MessageBox.Show(Text, Caption)
+    End Sub
+
+    ''' <summary>
+    ''' 图片文件夹中能识别格式的图片，按文件名排序
+    ''' </summary>
+    Private Function GetAllPicList() As List(Of String)
+        Return IO.Directory.GetFiles(Picdir).Where(Function(p) GetImageFileForm(p) <> -1).OrderBy(Function(p) p).ToList()
+    End Function
+
+    ''' <summary>
+    ''' 尚未飞行的图片
+    ''' </summary>
+    Private Function GetChangedPicList() As List(Of String)
+        Return GetAllPicList().Where(Function(p) Not myentries.Exists(Function(f) f.FlyStart AndAlso f.ImagePath = p)).ToList()
+    End Function
+
+    ''' <summary>
+    ''' 加载图片，大于 200 或小于 30 像素的记入 sb_config 或 sb_config2，不返回
+    ''' </summary>
+    Friend Function LoadPicImages(ByVal paths As List(Of String)) As List(Of Image)
+        Dim images As List(Of Image) = New List(Of Image)()
+        For Each path As String In paths
+            Dim img As Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(path)))
+            If img.Width > 200 OrElse img.Height > 200 Then
+                sb_config.AppendLine(IO.Path.GetFileName(path))
+            ElseIf img.Width < 30 OrElse img.Height < 30 Then
+                sb_config2.AppendLine(IO.Path.GetFileName(path))
+            Else
+                img.Tag = path
+                images.Add(img)
+            End If
+        Next
+        Return images
+    End Function
+
+    ''' <summary>
+    ''' 每张图片在工作区的随机位置以随机速度开始飞行
+    ''' </summary>
+    Private Sub StartFlyImages(ByVal images As List(Of Image))
+        Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
+        For Each img As Image In images
+            Dim f As Fly = New Fly(img)
+            f.ImagePath = CStr(img.Tag)
+            f.Location = New Point(FlyRandom.Next(area.Left, Math.Max(area.Left, area.Right - img.Width)), FlyRandom.Next(area.Top, Math.Max(area.Top, area.Bottom - img.Height)))
+            f.Velocity = New Point(FlyRandom.Next(1, 6) * (FlyRandom.Next(2) * 2 - 1), FlyRandom.Next(1, 6) * (FlyRandom.Next(2) * 2 - 1))
+            f.FlyStart = True
+            f.Show()
+            myentries.Add(f)
+            Numpic = Numpic + 1
+        Next
+    End Sub
+
+    Private Sub StopAllFly_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 托盘菜单项1_2.Click
+        For Each f As Fly In myentries
+            If f.FlyStart Then f.Destroy()
+        Next
+        myentries.Clear()
+        Numpic = 0
+        FlyGlobal.Images.Clear()
+        短间隔定时器.Enabled = False
+        长间隔定时器.Enabled = False
+        托盘菜单项2.Enabled = False
+    End Sub
+
+    Private Sub 短间隔定时器_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles 短间隔定时器.Tick
+        For Each f As Fly In myentries
+            If f.FlyStart Then f.FlyStep()
+        Next
+    End Sub
 
 End Class
