@@ -20,21 +20,22 @@ Public Module BSAPI
     Public Sub WriteINI(ByVal Section As String, ByVal Key As String, ByVal Value As String, ByVal FileName As String)
         Dim lines As List(Of String) = New List(Of String)()
         If IO.File.Exists(FileName) Then lines.AddRange(IO.File.ReadAllLines(FileName))
-        Dim i As Integer = FindKey(lines.ToArray(), Section, Key)
+        Dim entry As String = Key & "=" & Value
+        Dim i As Integer = FindKey(lines, Section, Key)
         If i >= 0 Then
-            lines(i) = Key & "=" & Value
+            lines(i) = entry
         Else
             Dim start As Integer = lines.FindIndex(Function(l) IsSection(l, Section))
             If start < 0 Then
                 lines.Add("[" & Section & "]")
-                lines.Add(Key & "=" & Value)
+                lines.Add(entry)
             Else
                 ' 插入到该节最后
                 Dim last As Integer = start + 1
                 Do While last < lines.Count AndAlso Not lines(last).Trim().StartsWith("[")
                     last = last + 1
                 Loop
-                lines.Insert(last, Key & "=" & Value)
+                lines.Insert(last, entry)
             End If
         End If
         IO.File.WriteAllLines(FileName, lines)
@@ -45,9 +46,9 @@ Public Module BSAPI
     End Function
 
     ' 返回键所在的行号，没有时返回 -1
-    Private Function FindKey(ByVal Lines As String(), ByVal Section As String, ByVal Key As String) As Integer
+    Private Function FindKey(ByVal Lines As IList(Of String), ByVal Section As String, ByVal Key As String) As Integer
         Dim inSection As Boolean = False
-        For i As Integer = 0 To Lines.Length - 1
+        For i As Integer = 0 To Lines.Count - 1
             Dim l As String = Lines(i).Trim()
             If l.StartsWith("[") Then
                 inSection = IsSection(l, Section)
