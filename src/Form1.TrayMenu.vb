@@ -11,7 +11,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Refuses to start more once 10 or more pictures exist, unless a skin change is pending.
     ''' </summary>
-    Private Sub 开始ToolStripMenuItem1_Click(ByVal e As Object, ByVal m As EventArgs) Handles 托盘菜单项1_1.Click
+    Private Sub 开始ToolStripMenuItem1_Click(ByVal e As Object, ByVal m As EventArgs) Handles 开始ToolStripMenuItem1.Click
         If Numpic > 0 Then
             isNormalRun()
         End If
@@ -99,13 +99,13 @@ Partial Public Class Form1
                 ' from swflist.
                 FlyGlobal.Images.Add(CType(swflist(i).Clone(), Image))
             Next
-            托盘菜单项2.Enabled = True
+            停止自己ToolStripMenuItem.Enabled = True
         End If
     End Sub
 
 #Region "停止自己"
 
-    Private Sub 停止自己ToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles 托盘菜单项2.Click
+    Private Sub 停止自己ToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles 停止自己ToolStripMenuItem.Click
         Dim i As Integer
         ' Assumes myentries holds at least Numpic entries; only running pictures are destroyed.
         For i = 0 To Numpic - 1
@@ -117,12 +117,12 @@ Partial Public Class Form1
 
 #End Region
 
-    Private Sub SoundToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles 托盘菜单项5.Click
+    Private Sub SoundToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles SoundToolStripMenuItem.Click
         If changeini_sound Then
-            托盘菜单项5.Image = My.Resources.sound_off
+            SoundToolStripMenuItem.Image = My.Resources.sound_off
             changeini_sound = False
         Else
-            托盘菜单项5.Image = My.Resources.sound_on
+            SoundToolStripMenuItem.Image = My.Resources.sound_on
             changeini_sound = True
         End If
         BSAPI.WriteINI("Main", "", CStr(IIf(changeini_sound, "", "")), iniFileName)

@@ -296,7 +296,7 @@ Partial Public Class Form1
         Next
     End Sub
 
-    Private Sub StopAllFly_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 托盘菜单项1_2.Click
+    Private Sub StopAllFly_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 停止全部ToolStripMenuItem.Click
         For Each f As Fly In myentries
             If f.FlyStart Then f.Destroy()
         Next
@@ -305,7 +305,7 @@ Partial Public Class Form1
         FlyGlobal.Images.Clear()
         短间隔定时器.Enabled = False
         长间隔定时器.Enabled = False
-        托盘菜单项2.Enabled = False
+        停止自己ToolStripMenuItem.Enabled = False
     End Sub
 
     Private Sub 短间隔定时器_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles 短间隔定时器.Tick

@@ -61,13 +61,13 @@ Public Class FormTests
     Public Sub Start_FliesEachPicture_AndASecondStartOnlyThoseAddedSince()
         Dim a As String = MakePic("a.png", 40, 50)
         Dim b As String = MakePic("b.png", 60, 60)
-        form.托盘菜单项1_1.PerformClick()
+        form.开始ToolStripMenuItem1.PerformClick()
         Assert.Equal({a, b}, Flying.Select(Function(f) f.ImagePath))
         Assert.All(Flying, Sub(f) Assert.True(f.FlyStart AndAlso f.Visible))
-        Assert.True(form.托盘菜单项2.Enabled)
+        Assert.True(form.停止自己ToolStripMenuItem.Enabled)
 
         Dim c As String = MakePic("c.png", 70, 70)
-        form.托盘菜单项1_1.PerformClick()
+        form.开始ToolStripMenuItem1.PerformClick()
         Assert.Equal({a, b, c}, Flying.Select(Function(f) f.ImagePath))
         Assert.Equal(3, form.Numpic)
     End Sub
@@ -76,8 +76,8 @@ Public Class FormTests
     Public Sub Stop_StopsEveryFlyingPicture()
         MakePic("a.png", 40, 50)
         MakePic("b.png", 60, 60)
-        form.托盘菜单项1_1.PerformClick()
-        form.托盘菜单项2.PerformClick()
+        form.开始ToolStripMenuItem1.PerformClick()
+        form.停止自己ToolStripMenuItem.PerformClick()
         Assert.Equal(2, Flying.Count)
         Assert.All(Flying, Sub(f) Assert.False(f.FlyStart OrElse f.Visible))
     End Sub
@@ -85,32 +85,32 @@ Public Class FormTests
     <Fact>
     Public Sub StopAll_EmptiesTheListAndNumpic()
         MakePic("a.png", 40, 50)
-        form.托盘菜单项1_1.PerformClick()
+        form.开始ToolStripMenuItem1.PerformClick()
         Dim fly As Fly = Flying(0)
-        form.托盘菜单项1_2.PerformClick()
+        form.停止全部ToolStripMenuItem.PerformClick()
         Assert.Empty(Flying)
         Assert.Equal(0, form.Numpic)
         Assert.False(fly.Visible)
-        Assert.False(form.托盘菜单项2.Enabled)
+        Assert.False(form.停止自己ToolStripMenuItem.Enabled)
     End Sub
 
     <Fact>
     Public Sub Sound_SwapsTheItemImage_AndWritesTheIniFile()
         Dim ini As String = Field(Of String)("iniFileName")
         If IO.File.Exists(ini) Then IO.File.Delete(ini)
-        Dim before As Image = form.托盘菜单项5.Image
-        form.托盘菜单项5.PerformClick()
-        Dim soundOn As Image = form.托盘菜单项5.Image
+        Dim before As Image = form.SoundToolStripMenuItem.Image
+        form.SoundToolStripMenuItem.PerformClick()
+        Dim soundOn As Image = form.SoundToolStripMenuItem.Image
         Assert.NotSame(before, soundOn)
         Assert.Contains("[Main]", IO.File.ReadAllText(ini))
-        form.托盘菜单项5.PerformClick()
-        Assert.NotSame(soundOn, form.托盘菜单项5.Image)
+        form.SoundToolStripMenuItem.PerformClick()
+        Assert.NotSame(soundOn, form.SoundToolStripMenuItem.Image)
     End Sub
 
     <Fact>
     Public Sub ATickOfTheShortTimer_MovesAFlyingPicture()
         MakePic("a.png", 40, 50)
-        form.托盘菜单项1_1.PerformClick()
+        form.开始ToolStripMenuItem1.PerformClick()
         Dim start As Point = Flying(0).Location
         Dim deadline As Date = Now.AddSeconds(3)
         Do While Flying(0).Location = start AndAlso Now < deadline
@@ -151,10 +151,10 @@ Public Class FormTests
         For i As Integer = 1 To 10
             MakePic("p" & i & ".png", 40, 40)
         Next
-        form.托盘菜单项1_1.PerformClick()
+        form.开始ToolStripMenuItem1.PerformClick()
         Assert.Equal(10, form.Numpic)
         MakePic("p11.png", 40, 40)
-        Assert.Equal(1, ClickClosingDialogs(form.托盘菜单项1_1))
+        Assert.Equal(1, ClickClosingDialogs(form.开始ToolStripMenuItem1))
         Assert.Equal(10, form.Numpic)
         Assert.Equal(10, Flying.Count)
     End Sub

@@ -35,9 +35,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property 托盘菜单项2图片() As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property 停止自己图片() As Global.System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("托盘菜单项2图片"), Global.System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("停止自己图片"), Global.System.Drawing.Bitmap)
             End Get
         End Property
 
