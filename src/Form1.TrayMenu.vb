@@ -11,7 +11,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Refuses to start more once 10 or more pictures exist, unless a skin change is pending.
     ''' </summary>
-    Private Sub 开始ToolStripMenuItem1_Click(ByVal e As Object, ByVal m As EventArgs) Handles 开始ToolStripMenuItem1.Click
+    Private Sub 开始ToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 开始ToolStripMenuItem1.Click
         If Numpic > 0 Then
             isNormalRun()
         End If
@@ -105,7 +105,7 @@ Partial Public Class Form1
 
 #Region "停止自己"
 
-    Private Sub 停止自己ToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles 停止自己ToolStripMenuItem.Click
+    Private Sub 停止自己ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 停止自己ToolStripMenuItem.Click
         Dim i As Integer
         ' Assumes myentries holds at least Numpic entries; only running pictures are destroyed.
         For i = 0 To Numpic - 1
@@ -117,7 +117,7 @@ Partial Public Class Form1
 
 #End Region
 
-    Private Sub SoundToolStripMenuItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles SoundToolStripMenuItem.Click
+    Private Sub SoundToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SoundToolStripMenuItem.Click
         If changeini_sound Then
             SoundToolStripMenuItem.Image = My.Resources.sound_off
             changeini_sound = False
