@@ -1,10 +1,9 @@
 Option Strict Off
 Option Explicit On
 Partial Public Class Form1
-    Private pic As List(Of Fly)
     Dim strbg As String
 
-    Dim sb_config As New Text.StringBuilder, sb_config2 As New Text.StringBuilder
+    Dim sb_toolarge As New Text.StringBuilder, sb_toosmall As New Text.StringBuilder
     Dim haschangeini As Boolean
     Dim changeini_name As String, changeini_skin As Boolean, changeini_sound As Boolean, changeini_skinnum As Integer
 
@@ -66,22 +65,22 @@ Partial Public Class Form1
             FlyGlobal.IsLoading = False
             Return
         End If
-        Dim swflist As List(Of Image) = LoadPicImages(piclist)
-        If sb_config.Length > 0 Then
-            sb_config.AppendLine()
-            sb_config.Append("" & 30 & "" & 200 & "" & 30 & "" & 200 & "")
-            MyMSGbox(sb_config.ToString(), AppName)
+        Dim imglist As List(Of Image) = LoadPicImages(piclist)
+        If sb_toolarge.Length > 0 Then
+            sb_toolarge.AppendLine()
+            sb_toolarge.Append("" & 30 & "" & 200 & "" & 30 & "" & 200 & "")
+            MyMSGbox(sb_toolarge.ToString(), AppName)
         End If
-        If sb_config2.Length > 0 Then
-            sb_config2.Append("")
-            sb_config2.Append("" & 30 & "" & 200 & "" & 30 & "" & 200 & "")
-            MyMSGbox(sb_config2.ToString(), AppName)
+        If sb_toosmall.Length > 0 Then
+            sb_toosmall.Append("")
+            sb_toosmall.Append("" & 30 & "" & 200 & "" & 30 & "" & 200 & "")
+            MyMSGbox(sb_toosmall.ToString(), AppName)
         End If
         ' Cleared so the same messages are not shown again on the next start.
-        sb_config.Clear()
-        sb_config2.Clear()
+        sb_toolarge.Clear()
+        sb_toosmall.Clear()
         FlyGlobal.IsLoading = False
-        If swflist.Count > 0 Then
+        If imglist.Count > 0 Then
             If changeini_skin Then
                 ' Old pictures are stopped first; DoEvents and the pause let queued messages run
                 ' before new ones start.
@@ -91,13 +90,13 @@ Partial Public Class Form1
             End If
             短间隔定时器.Enabled = True
             长间隔定时器.Enabled = True
-            StartFlyImages(swflist)
+            StartFlyImages(imglist)
             changeini_skin = False
             haschangeini = True
-            For i As Integer = 0 To swflist.Count - 1
+            For i As Integer = 0 To imglist.Count - 1
                 ' Clones go into FlyGlobal.Images, so that list keeps its own images, separate
-                ' from swflist.
-                FlyGlobal.Images.Add(CType(swflist(i).Clone(), Image))
+                ' from imglist.
+                FlyGlobal.Images.Add(CType(imglist(i).Clone(), Image))
             Next
             停止自己ToolStripMenuItem.Enabled = True
         End If

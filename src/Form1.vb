@@ -261,16 +261,16 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' 加载图片，大于 200 或小于 30 像素的记入 sb_config 或 sb_config2，不返回
+    ''' 加载图片，大于 200 或小于 30 像素的记入 sb_toolarge 或 sb_toosmall，不返回
     ''' </summary>
     Friend Function LoadPicImages(ByVal paths As List(Of String)) As List(Of Image)
         Dim images As List(Of Image) = New List(Of Image)()
         For Each path As String In paths
             Dim img As Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(path)))
             If img.Width > 200 OrElse img.Height > 200 Then
-                sb_config.AppendLine(IO.Path.GetFileName(path))
+                sb_toolarge.AppendLine(IO.Path.GetFileName(path))
             ElseIf img.Width < 30 OrElse img.Height < 30 Then
-                sb_config2.AppendLine(IO.Path.GetFileName(path))
+                sb_toosmall.AppendLine(IO.Path.GetFileName(path))
             Else
                 img.Tag = path
                 images.Add(img)

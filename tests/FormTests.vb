@@ -142,8 +142,8 @@ Public Class FormTests
         MakePic("short.png", 50, 29)
         Dim images As List(Of Image) = form.LoadPicImages(IO.Directory.GetFiles(PicDir).ToList())
         Assert.Equal({fits}, images.Select(Function(i) CStr(i.Tag)))
-        Assert.Equal("wide.png", Field(Of System.Text.StringBuilder)("sb_config").ToString().Trim())
-        Assert.Equal("short.png", Field(Of System.Text.StringBuilder)("sb_config2").ToString().Trim())
+        Assert.Equal("wide.png", Field(Of System.Text.StringBuilder)("sb_toolarge").ToString().Trim())
+        Assert.Equal("short.png", Field(Of System.Text.StringBuilder)("sb_toosmall").ToString().Trim())
     End Sub
 
     <Fact>
