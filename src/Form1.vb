@@ -167,7 +167,7 @@ Partial Public Class Form1
     ''' <param name="ImageFilePath">图片路径</param>
     ''' <returns></returns>
     Public Function GetImageFileForm(ByVal ImageFilePath As String) As ImageForm
-        Dim ForMat As ImageForm
+        Dim Format As ImageForm
 
         ' Six bytes, indices 0 to 5. The tests below read only indices 0 to 4.
         Dim Bytes(5) As Byte
@@ -188,44 +188,44 @@ Partial Public Class Form1
                 .Close()
 
                 If Bytes(0) = 66 And Bytes(1) = 77 Then
-                    ForMat = ImageForm.BMP
+                    Format = ImageForm.BMP
                 ElseIf Bytes(0) = 255 And Bytes(1) = 216 Then
-                    ForMat = ImageForm.JPEG
+                    Format = ImageForm.JPEG
                 ElseIf Bytes(0) = 71 And Bytes(1) = 73 And Bytes(2) = 70 And Bytes(4) = 57 Then
-                    ForMat = ImageForm.GIF89
+                    Format = ImageForm.GIF89
                 ElseIf Bytes(0) = 71 And Bytes(1) = 73 And Bytes(2) = 70 And Bytes(4) = 55 Then
-                    ForMat = ImageForm.GIF87
+                    Format = ImageForm.GIF87
                 ElseIf Bytes(0) = 137 And Bytes(1) = 80 Then
-                    ForMat = ImageForm.PNG
+                    Format = ImageForm.PNG
                 ElseIf Bytes(0) = 73 And Bytes(1) = 73 Then
-                    ForMat = ImageForm.TIFF
+                    Format = ImageForm.TIFF
                 ElseIf Bytes(0) = 77 And Bytes(1) = 77 Then
-                    ForMat = ImageForm.TIFF
+                    Format = ImageForm.TIFF
                 ElseIf Bytes(2) = 1 And Bytes(4) = 1 Then
-                    ForMat = ImageForm.ICO
+                    Format = ImageForm.ICO
                 ElseIf Bytes(2) = 2 And Bytes(4) = 1 Then
-                    ForMat = ImageForm.CUR
+                    Format = ImageForm.CUR
                 ElseIf Bytes(0) = 82 And Bytes(1) = 73 And Bytes(2) = 70 And Bytes(3) = 70 Then
-                    ForMat = ImageForm.ANI
+                    Format = ImageForm.ANI
                 ElseIf Bytes(2) = 2 And Bytes(4) = 0 Then
-                    ForMat = ImageForm.TGA_Normal
+                    Format = ImageForm.TGA_Normal
                 ElseIf Bytes(2) = 16 And Bytes(4) = 0 Then
-                    ForMat = ImageForm.TGA_RLE
+                    Format = ImageForm.TGA_RLE
                 ElseIf Bytes(0) = 10 Then
-                    ForMat = ImageForm.PCX
+                    Format = ImageForm.PCX
                 Else
                     ' A file that matches no pattern gets -1 through conversion to the enum.
-                    ForMat = -1
+                    Format = -1
                 End If
             End With
         Else
             ' A missing file also gives -1, so a caller cannot tell a missing file from an
             ' unrecognised one.
-            ForMat = -1
+            Format = -1
         End If
 
-        ' Every branch above assigns ForMat, so the value returned is always a match or -1.
-        Return ForMat
+        ' Every branch above assigns Format, so the value returned is always a match or -1.
+        Return Format
 
     End Function
 
