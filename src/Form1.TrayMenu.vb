@@ -21,7 +21,7 @@ Partial Public Class Form1
         ' Every exit after this point must reset IsLoading, as both the empty-list return and the
         ' normal path do.
         FlyGlobal.IsLoading = True
-        Dim piclist As List(Of String) = New List(Of String)
+        Dim piclist As List(Of String)
         If haschangeini Then
             piclist = GetChangedPicList()
         Else
