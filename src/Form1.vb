@@ -297,9 +297,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub StopAllFly_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 停止全部ToolStripMenuItem.Click
-        For Each f As Fly In myentries
-            If f.FlyStart Then f.Destroy()
-        Next
+        停止自己ToolStripMenuItem_Click(sender, e)
         myentries.Clear()
         Numpic = 0
         FlyGlobal.Images.Clear()
